@@ -1,0 +1,16 @@
+Imports System.Windows.Controls
+
+Public Class AmountSpentValidationRule
+    Inherits System.Windows.Controls.ValidationRule
+    Public Overrides Function Validate(ByVal value As Object, ByVal cultureInfo As System.Globalization.CultureInfo) As System.Windows.Controls.ValidationResult
+        ' CDbl throws on non-numeric text and turns Nothing into 0, so zero and empty values pass.
+        Dim Value_Amount As Double = CDbl(value)
+        If Value_Amount < 0 Then
+            Return New ValidationResult(False, "The amount spent cannot be a negative amount.")
+        ElseIf IsNothing(Value_Amount) Then
+            Return New ValidationResult(False, "The amount spent cannot be a negative amount.")
+        Else
+            Return New ValidationResult(True, Nothing)
+        End If
+    End Function
+End Class

@@ -1,0 +1,46 @@
+Imports System.Globalization
+
+''' <summary>
+''' Class that calculates the percentage
+''' </summary>
+''' <remarks>Key is that all categories need to be present as additive percent matrix</remarks>
+Public NotInheritable Class CalculatePercentage
+
+    ''' <summary>
+    ''' Method that calculates the pct for a category
+    ''' </summary>
+    ''' <param name="price">Observable Collection of Expenses</param>
+    ''' <returns>Updated value of each category percentage (if any</returns>
+    Public Function Percentage(ByVal price As ObjectModel.ObservableCollection(Of Expense)) As String
+
+        Dim itemPerCategoryPercent As Double = 0
+        Dim total As Double = 0
+        Dim i As Integer
+        ' With zero or one expense the result is 100% by definition, formatted as "100.00 %".
+        If price.Count.Equals(0) Or price.Count.Equals(1) Then
+            itemPerCategoryPercent = 1
+            Return ((itemPerCategoryPercent).ToString("P", CultureInfo.InvariantCulture))
+        Else
+
+            If price.Count >= 2 Then
+                i = 0
+                While i < price.Count
+                    total += price(i).Price
+                    i += 1
+                End While
+                i = 0
+                ' Each pass overwrites the value, so only the last expense's share is returned.
+                ' For prices 30 and 70 the result is 70/100, "70.00 %".
+                Do
+                    ' If all prices are zero, total is 0 and 0/0 gives NaN.
+                    itemPerCategoryPercent = ((price(i).Price / total))
+                    i += 1
+                Loop While i < price.Count
+            End If
+
+        End If
+
+        Return (itemPerCategoryPercent.ToString("P", CultureInfo.InvariantCulture))
+    End Function
+
+End Class

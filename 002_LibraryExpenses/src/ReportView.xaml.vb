@@ -1,0 +1,16 @@
+Partial Public Class ReportView
+
+    ''' <summary>
+    ''' The given view model becomes the DataContext, the source for this view's bindings.
+    ''' </summary>
+    Public Sub New(vm As ReportViewModel)
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        Me.DataContext = vm
+
+    End Sub
+
+End Class
