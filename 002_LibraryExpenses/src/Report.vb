@@ -163,7 +163,7 @@ Inherits MarshalByRefObject
         Dim CreateXmlReport As New CreateXML
 
         ' The XML is written on a thread pool thread, so this returns before the file is written.
-        Threading.ThreadPool.QueueUserWorkItem(Sub() CreateXmlReport.ReportXML(ListofExpense))
+        System.Threading.ThreadPool.QueueUserWorkItem(Sub() CreateXmlReport.ReportXML(ListofExpense))
 
     End Sub
 #End Region
@@ -182,7 +182,7 @@ Inherits MarshalByRefObject
 
         ' statusmsg is read as soon as the work item is queued, without waiting for the send to
         ' finish.
-        Threading.ThreadPool.QueueUserWorkItem(Sub() EmailContent.EmailXMLToUser(recepient))
+        System.Threading.ThreadPool.QueueUserWorkItem(Sub() EmailContent.EmailXMLToUser(recepient))
         Return EmailContent.statusmsg
 
     End Function
