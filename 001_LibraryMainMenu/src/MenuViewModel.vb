@@ -39,6 +39,7 @@ Public Class MenuViewModel : Inherits ViewModelBase
 
         displayExpense = New DelegateCommand(AddressOf ExpDisplay)
         displaySaving = New DelegateCommand(AddressOf SavDisplay)
+        displayDebt = New DelegateCommand(AddressOf DbtDisplay)
 
     End Sub
 #End Region 'Constructor

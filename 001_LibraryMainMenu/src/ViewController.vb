@@ -67,9 +67,8 @@ Public Class ViewController
         If IsNothing(view) Then
             view = CType(container.Resolve(GetType(ReportView)), ReportView)
             region.Add(View, "ReportView")
-        Else
-            region.Activate(view)
         End If
+        region.Activate(view)
 
         ' If the view's DataContext is not a ReportViewModel, the report is skipped silently.
         Dim Vm = TryCast(view.DataContext(), ReportViewModel)

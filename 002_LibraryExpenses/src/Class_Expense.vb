@@ -10,7 +10,8 @@ Public Class ExpenseModule
     Private regionManager As Microsoft.Practices.Prism.Regions.IRegionManager
     Private container As Microsoft.Practices.Unity.IUnityContainer
 
-    Public Sub New(ByVal container As Microsoft.Practices.Unity.IUnityContainer)
+    Public Sub New(ByVal container As Microsoft.Practices.Unity.IUnityContainer, ByVal regionManager As Microsoft.Practices.Prism.Regions.IRegionManager)
+        Me.regionManager = regionManager
         ' Both views are registered as Object under their own names so they can be resolved by
         ' string key. Unity's RegisterType returns the same container, so the field still holds
         ' the injected container.
