@@ -67,6 +67,7 @@ Namespace Events
             Private ReadOnly weakTarget As WeakReference
             Private ReadOnly method As System.Reflection.MethodInfo
             Private ReadOnly context As SynchronizationContext
+            Private ReadOnly threadId As Integer = Thread.CurrentThread.ManagedThreadId
 
             Public Sub New(ByVal action As Action(Of TPayload), ByVal keepAlive As Boolean, ByVal context As SynchronizationContext)
                 If keepAlive OrElse action.Target Is Nothing Then
@@ -91,7 +92,7 @@ Namespace Events
                     If target Is Nothing Then Return
                     action = CType([Delegate].CreateDelegate(GetType(Action(Of TPayload)), target, method), Action(Of TPayload))
                 End If
-                If context Is Nothing OrElse context Is SynchronizationContext.Current Then
+                If context Is Nothing OrElse threadId = Thread.CurrentThread.ManagedThreadId Then
                     action(payload)
                 Else
                     context.Post(Sub(state) action(payload), Nothing)
