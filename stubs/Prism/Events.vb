@@ -47,7 +47,7 @@ Namespace Events
 
         Public Sub Subscribe(ByVal action As Action(Of TPayload), ByVal threadOption As ThreadOption, ByVal keepSubscriberReferenceAlive As Boolean)
             SyncLock subscriptions
-                subscriptions.Add(New Subscription(action, keepSubscriberReferenceAlive, SynchronizationContext.Current))
+                subscriptions.Add(New Subscription(action, keepSubscriberReferenceAlive))
             End SyncLock
         End Sub
 
@@ -66,17 +66,17 @@ Namespace Events
             Private ReadOnly strongAction As Action(Of TPayload)
             Private ReadOnly weakTarget As WeakReference
             Private ReadOnly method As System.Reflection.MethodInfo
-            Private ReadOnly context As SynchronizationContext
+            ' Both are taken on the subscribing thread.
+            Private ReadOnly context As SynchronizationContext = SynchronizationContext.Current
             Private ReadOnly threadId As Integer = Thread.CurrentThread.ManagedThreadId
 
-            Public Sub New(ByVal action As Action(Of TPayload), ByVal keepAlive As Boolean, ByVal context As SynchronizationContext)
+            Public Sub New(ByVal action As Action(Of TPayload), ByVal keepAlive As Boolean)
                 If keepAlive OrElse action.Target Is Nothing Then
                     strongAction = action
                 Else
                     weakTarget = New WeakReference(action.Target)
                     method = action.Method
                 End If
-                Me.context = context
             End Sub
 
             Public ReadOnly Property IsAlive As Boolean
