@@ -25,6 +25,7 @@ Public Class SavingTests
         vm.CalculateCommand.Execute(Nothing)
 
         Assert.Equal({2100.0, 2205.0, 2315.25}, vm.ListOfSaving.Select(Function(s) s.SavingFutureValue))
+        Assert.Equal({New KeyValuePair(Of Integer, Double)(1, 2100.0), New KeyValuePair(Of Integer, Double)(2, 2205.0), New KeyValuePair(Of Integer, Double)(3, 2315.25)}, vm.LineValue)
     End Sub
 
     <Theory>
