@@ -16,6 +16,7 @@ Public Class MenuViewModel : Inherits ViewModelBase
     Private displayExpense As ICommand
     Private displaySaving As ICommand
     Private displayDebt As ICommand
+    Private savingViewRegistered As Boolean
 
 
     Private ReadOnly eventaggregator As IEventAggregator
@@ -89,8 +90,11 @@ Public Class MenuViewModel : Inherits ViewModelBase
     End Sub
     Private Sub SavDisplay()
         ' The factory defers resolving SavingView from the container until the region asks for
-        ' it.
-        regionManager.RegisterViewWithRegion(RegionNames.MainRegion, Function() container.Resolve(Of SavingView)())
+        ' it. Only the first click registers it, so later clicks show that same view.
+        If Not savingViewRegistered Then
+            regionManager.RegisterViewWithRegion(RegionNames.MainRegion, Function() container.Resolve(Of SavingView)())
+            savingViewRegistered = True
+        End If
         ' The savings view is registered with the main region before the section is announced.
         eventaggregator.GetEvent(Of ButtonSelectedEvent)().Publish("Saving")
 

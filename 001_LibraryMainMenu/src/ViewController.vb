@@ -61,9 +61,9 @@ Public Class ViewController
 
         ' The main region must already exist in the region manager.
         region = Me.regionManager.Regions(RegionNames.MainRegion)
-        ' Reuses the report view added under this name, so repeated requests never stack duplicate
-        ' views.
-        Dim view As ReportView = TryCast(region.GetView("ReportView"), ReportView)
+        ' Reuses the region's report view, named or not (ModuleInit adds one without a name), so
+        ' requests never stack duplicate views.
+        Dim view As ReportView = region.Views.OfType(Of ReportView)().FirstOrDefault()
         If IsNothing(view) Then
             view = CType(container.Resolve(GetType(ReportView)), ReportView)
             region.Add(View, "ReportView")
