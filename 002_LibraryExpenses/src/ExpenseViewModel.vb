@@ -215,7 +215,8 @@ Public NotInheritable Class ExpenseViewModel
     End Property
 
     ''' <summary>
-    ''' Does nothing on an empty list. The price is read from the selected entry before RemoveAt, so
+    ''' Does nothing on an empty list, or with no row selected (ItemIndex -1, as after a removal).
+    ''' The price is read from the selected entry before RemoveAt, so
     ''' moving the removal earlier would read the next entry's price. Example: income 1000 with
     ''' expenses 300 and 200 gives a total of 500 and a balance of 500. Removing the 200 entry gives
     ''' a total of 300 and a balance of 700, shown in green.
@@ -223,7 +224,7 @@ Public NotInheritable Class ExpenseViewModel
     Private Sub RemoveExpense()
         Dim index As Integer = 0
 
-        If ListofExpense.Count.Equals(index) Then
+        If ListofExpense.Count.Equals(index) OrElse ItemIndex < index Then
 
         Else
             'Remove Pie chart Value 
@@ -236,7 +237,7 @@ Public NotInheritable Class ExpenseViewModel
             _remainingBalance = RemainingBalance + ListofExpense(ItemIndex).Price
             RemainingBalance = _remainingBalance
             'Change Remainingcolor
-            If RemainingBalance <= -1.0 Then
+            If RemainingBalance < 0.0 Then
                 _colorExpense = Brushes.Red
             ElseIf RemainingBalance >= 0.0 Then
                 _colorExpense = Brushes.Green
@@ -247,8 +248,9 @@ Public NotInheritable Class ExpenseViewModel
             ColorExpense = _colorExpense
 
             ListofExpense.RemoveAt(ItemIndex)
-            ' The report is enabled only while the list has entries.
+            ' The report and Remove are enabled only while the list has entries.
             m_ReportCommand.RaiseCanExecuteChanged()
+            m_ContextMenuRemove.RaiseCanExecuteChanged()
 
         End If
 
@@ -328,7 +330,7 @@ Public NotInheritable Class ExpenseViewModel
         If Not (IsNothing(MonthlyAmount)) And IsNumeric(MonthlyAmount) Then
             _remainingBalance = check.RemaingBalance(MonthlyAmount, TotalExpense)
             RemainingBalance = _remainingBalance
-            If RemainingBalance <= -1.0 Then
+            If RemainingBalance < 0.0 Then
                 _colorExpense = Brushes.Red
             ElseIf RemainingBalance >= 0.0 Then
                 _colorExpense = Brushes.Green
@@ -401,6 +403,7 @@ Public NotInheritable Class ExpenseViewModel
                 _valuelist = pieChartData.PieChartExpenseKeyValuePair(Category, Price)
                 ExpensePieChartKeyValue = _valuelist
                 ReportCommand.RaiseCanExecuteChanged()
+                ContextMenuRemove.RaiseCanExecuteChanged()
             Else
                 MessageBox.Show(Category & " already exits in your expense list.", "Duplicate value", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End If
