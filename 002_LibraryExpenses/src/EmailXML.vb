@@ -51,6 +51,10 @@ Public NotInheritable Class EmailXML
         Catch ex As System.Net.Mail.SmtpException
             statusmsg = "Error sending message"
             MessageBox.Show("Your network blocks Financial Outlook to send an email to your recepient.", "Sending Email Failure", MessageBoxButton.OK, MessageBoxImage.Error)
+        Finally
+            ' Disposing the message also disposes its attachment, which releases budget.xml.
+            message.Dispose()
+            sc.Dispose()
         End Try
 
     End Sub

@@ -144,8 +144,11 @@ Inherits MarshalByRefObject
             Return xpsd.GetFixedDocumentSequence()
         Catch exc As Exception
             ' On any failure the message is shown and Nothing is returned, so callers must handle
-            ' Nothing.
+            ' Nothing. The unused package is closed and its temp file deleted. On success it stays
+            ' open, as the returned document reads its pages from it.
             MsgBox(exc.Message)
+            xpsd.Close()
+            System.IO.File.Delete(filename)
         Finally
         End Try
 
@@ -180,9 +183,8 @@ Inherits MarshalByRefObject
 
         Dim EmailContent As New EmailXML
 
-        ' statusmsg is read as soon as the work item is queued, without waiting for the send to
-        ' finish.
-        System.Threading.ThreadPool.QueueUserWorkItem(Sub() EmailContent.EmailXMLToUser(recepient))
+        ' The send runs here, not on the thread pool, so statusmsg is read only after it ends.
+        EmailContent.EmailXMLToUser(recepient)
         Return EmailContent.statusmsg
 
     End Function
@@ -200,7 +202,8 @@ Inherits MarshalByRefObject
         ' ShowDialog returns a nullable Boolean; cancelling or closing the dialog writes nothing.
         If DialogSave.ShowDialog() = True Then
 
-            Using fStream As New FileStream(DialogSave.FileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+            ' Create truncates an existing file, so no bytes of a longer earlier report remain.
+            Using fStream As New FileStream(DialogSave.FileName, FileMode.Create, FileAccess.ReadWrite)
                 Dim texrange As New TextRange(flowDoc.ContentStart, flowDoc.ContentEnd)
                 texrange.Save(fStream, DataFormats.Rtf)
             End Using
