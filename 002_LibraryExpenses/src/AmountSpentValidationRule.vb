@@ -3,9 +3,11 @@ Imports System.Windows.Controls
 Public Class AmountSpentValidationRule
     Inherits System.Windows.Controls.ValidationRule
     Public Overrides Function Validate(ByVal value As Object, ByVal cultureInfo As System.Globalization.CultureInfo) As System.Windows.Controls.ValidationResult
-        ' CDbl throws on non-numeric text and turns Nothing into 0, so zero and empty values pass.
-        Dim Value_Amount As Double = CDbl(value)
-        If Value_Amount < 0 Then
+        ' The text is read with the binding's culture. Empty or non-numeric text fails; zero passes.
+        Dim Value_Amount As Double
+        If Not Double.TryParse(CStr(value), Globalization.NumberStyles.Any, cultureInfo, Value_Amount) Then
+            Return New ValidationResult(False, "This field accepts only numeric values.")
+        ElseIf Value_Amount < 0 Then
             Return New ValidationResult(False, "The amount spent cannot be a negative amount.")
         ElseIf IsNothing(Value_Amount) Then
             Return New ValidationResult(False, "The amount spent cannot be a negative amount.")

@@ -32,11 +32,12 @@ Public Class CurencyConverter
     Public Function ConvertBack(value As Object, targetType As System.Type, parameter As Object,
         culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.ConvertBack
         Try
-            ' ConvertBack hands the source the same currency text as Convert, not a number.
-            Return CDec(value.ToString()).ToString("C")
+            ' Currency text such as "$1,234.50" is read back as the Double it shows, 1234.5, with
+            ' the thread's current culture, as Convert formats it.
+            Return CDbl(value.ToString())
 
         Catch castEx As InvalidCastException
-            ' Non-numeric text makes CDec throw InvalidCastException. The user is told and Nothing
+            ' Non-numeric text makes CDbl throw InvalidCastException. The user is told and Nothing
             ' is returned.
             MessageBox.Show(value & " is not a valid amount.", "Wrong amount", MessageBoxButton.OK, MessageBoxImage.Error)
         Catch ex As Exception
