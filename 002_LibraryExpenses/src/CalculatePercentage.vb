@@ -29,11 +29,13 @@ Public NotInheritable Class CalculatePercentage
                     i += 1
                 End While
                 i = 0
-                ' Each pass overwrites the value, so only the last expense's share is returned.
-                ' For prices 30 and 70 the result is 70/100, "70.00 %".
+                ' Each expense keeps its own share in Percentage; the last expense's share is
+                ' returned. For prices 30 and 70 these are "30.00 %" and "70.00 %", and the result
+                ' is "70.00 %".
                 Do
                     ' If all prices are zero, total is 0 and 0/0 gives NaN.
                     itemPerCategoryPercent = ((price(i).Price / total))
+                    price(i).Percentage = itemPerCategoryPercent.ToString("P", CultureInfo.InvariantCulture)
                     i += 1
                 Loop While i < price.Count
             End If
