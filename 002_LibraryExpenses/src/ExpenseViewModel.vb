@@ -88,12 +88,13 @@ Public NotInheritable Class ExpenseViewModel
         Set(value As Double)
             ' A negative value is rejected and the previous income stays. The error entries are
             ' updated either way. AddCommand is re-evaluated because CanSubmit needs an income of
-            ' at least 1.
+            ' at least 1. The balance follows the new income at once.
             If IsMonthlyIncomeValid(value) Then
                 ExpenseModel.MontlyAmount = value
                 RaisePropertyChanged("MonthlyAmount")
                 RaiseErrorsChanged("MonthlyAmount")
                 AddCommand.RaiseCanExecuteChanged()
+                GetRemainingBalance()
             End If
         End Set
     End Property

@@ -51,10 +51,10 @@ Public Class ReportViewModel
     End Property
 
     ''' <summary>
-    ''' Only Nothing disables mailing. An empty string still enables the command.
+    ''' Nothing or an empty address disables mailing; an empty recipient would make the send throw.
     ''' </summary>
     Public Function CanEmail() As Boolean
-        If IsNothing(EmailReportTo) Then Return False Else Return True
+        If String.IsNullOrEmpty(EmailReportTo) Then Return False Else Return True
     End Function
 
     Public Property StatusMessage As String
