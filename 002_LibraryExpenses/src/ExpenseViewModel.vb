@@ -225,7 +225,7 @@ Public NotInheritable Class ExpenseViewModel
     Private Sub RemoveExpense()
         Dim index As Integer = 0
 
-        If ListofExpense.Count.Equals(index) OrElse ItemIndex < index Then
+        If ListofExpense.Count.Equals(index) OrElse ItemIndex < 0 Then
 
         Else
             'Remove Pie chart Value 
