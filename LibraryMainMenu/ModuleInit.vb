@@ -25,7 +25,7 @@ Public Class ModuleInit
         regionManager.RegisterViewWithRegion(RegionNames.CommandRegion, Function() container.Resolve(Of MenuView)())
         ' Resolving the controller subscribes it to menu and report events. The field keeps it
         ' alive for the weak report subscription.
-        viewController = CType(container.Resolve(GetType(ViewController)), ViewController)
+        viewController = container.Resolve(Of ViewController)()
         regionManager.RegisterViewWithRegion(RegionNames.MainRegion, Function() container.Resolve(Of ExpenseView)())
         regionManager.RegisterViewWithRegion(RegionNames.MainRegion, Function() container.Resolve(Of ReportView)())
     End Sub

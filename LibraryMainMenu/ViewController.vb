@@ -1,7 +1,6 @@
 Imports Infrastructure
 Imports Microsoft.Practices.Prism.Regions
 Imports Microsoft.Practices.Prism.Events
-Imports System.Text
 Imports System.Collections.ObjectModel
 Imports Microsoft.Practices.Unity
 Imports LibraryExpenses
@@ -33,7 +32,7 @@ Public Class ViewController
 
         ' Handlers run on the UI thread because they change views. True keeps a strong reference,
         ' so menu clicks reach this controller even if nothing else holds it.
-        eventAggregator.GetEvent(Of ButtonSelectedEvent)().Subscribe(AddressOf ExpenseClick, ThreadOption.UIThread, True)
+        eventAggregator.GetEvent(Of ButtonSelectedEvent)().Subscribe(AddressOf ButtonSelected, ThreadOption.UIThread, True)
         ' False holds the controller weakly, so reports are shown only while something keeps it
         ' alive; ModuleInit keeps it in a field.
         eventAggregator.GetEvent(Of ReportClickEvent)().Subscribe(AddressOf DisplayExpenseReport, ThreadOption.UIThread, False)
@@ -43,16 +42,12 @@ Public Class ViewController
     ''' buttonName must not be Nothing. The match is exact and case-sensitive, and any other name
     ''' does nothing.
     ''' </summary>
-    Private Sub ExpenseClick(ByVal buttonName As String)
+    Private Sub ButtonSelected(ByVal buttonName As String)
         If buttonName.Equals("Expense") Then
-            Dim view As New StringBuilder()
-            view.Append("ExpenseView")
-            regionManager.RequestNavigate(RegionNames.MainRegion, New Uri(view.ToString, UriKind.Relative))
+            regionManager.RequestNavigate(RegionNames.MainRegion, New Uri("ExpenseView", UriKind.Relative))
         End If
         If buttonName.Equals("Saving") Then
-            Dim view As New StringBuilder()
-            view.Append("SavingView")
-            regionManager.RequestNavigate(RegionNames.MainRegion, New Uri(view.ToString, UriKind.Relative))
+            regionManager.RequestNavigate(RegionNames.MainRegion, New Uri("SavingView", UriKind.Relative))
         End If
     End Sub
 
@@ -65,8 +60,8 @@ Public Class ViewController
         ' requests never stack duplicate views.
         Dim view As ReportView = region.Views.OfType(Of ReportView)().FirstOrDefault()
         If IsNothing(view) Then
-            view = CType(container.Resolve(GetType(ReportView)), ReportView)
-            region.Add(View, "ReportView")
+            view = container.Resolve(Of ReportView)()
+            region.Add(view, "ReportView")
         End If
         region.Activate(view)
 
