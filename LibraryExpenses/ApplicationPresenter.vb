@@ -22,12 +22,12 @@ Public Class ApplicationPresenter
     Public Function GetTotal() As Double
 
         Dim Total As Double
-        Dim int As Integer
+        Dim index As Integer
         Total = 0.0
-        int = 0
-        Do While int < ListOfExpense.Count
-            Total += ListOfExpense(int).Price
-            int += 1
+        index = 0
+        Do While index < ListOfExpense.Count
+            Total += ListOfExpense(index).Price
+            index += 1
         Loop
         Return Total
     End Function

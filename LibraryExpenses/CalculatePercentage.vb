@@ -9,23 +9,23 @@ Public NotInheritable Class CalculatePercentage
     ''' <summary>
     ''' Method that calculates the pct for a category
     ''' </summary>
-    ''' <param name="price">Observable Collection of Expenses</param>
+    ''' <param name="listOfExpense">Observable Collection of Expenses</param>
     ''' <returns>Updated value of each category percentage (if any</returns>
-    Public Function Percentage(ByVal price As ObjectModel.ObservableCollection(Of Expense)) As String
+    Public Function Percentage(ByVal listOfExpense As ObjectModel.ObservableCollection(Of Expense)) As String
 
         Dim itemPerCategoryPercent As Double = 0
         Dim total As Double = 0
         Dim i As Integer
         ' With zero or one expense the result is 100% by definition, formatted as "100.00 %".
-        If price.Count.Equals(0) Or price.Count.Equals(1) Then
+        If listOfExpense.Count.Equals(0) Or listOfExpense.Count.Equals(1) Then
             itemPerCategoryPercent = 1
             Return ((itemPerCategoryPercent).ToString("P", CultureInfo.InvariantCulture))
         Else
 
-            If price.Count >= 2 Then
+            If listOfExpense.Count >= 2 Then
                 i = 0
-                While i < price.Count
-                    total += price(i).Price
+                While i < listOfExpense.Count
+                    total += listOfExpense(i).Price
                     i += 1
                 End While
                 i = 0
@@ -34,10 +34,10 @@ Public NotInheritable Class CalculatePercentage
                 ' is "70.00 %".
                 Do
                     ' If all prices are zero, total is 0 and 0/0 gives NaN.
-                    itemPerCategoryPercent = ((price(i).Price / total))
-                    price(i).Percentage = itemPerCategoryPercent.ToString("P", CultureInfo.InvariantCulture)
+                    itemPerCategoryPercent = ((listOfExpense(i).Price / total))
+                    listOfExpense(i).Percentage = itemPerCategoryPercent.ToString("P", CultureInfo.InvariantCulture)
                     i += 1
-                Loop While i < price.Count
+                Loop While i < listOfExpense.Count
             End If
 
         End If

@@ -147,8 +147,7 @@ Public NotInheritable Class ExpenseViewModel
 #Region " Other Binding property "
     Public Property TotalExpense As Double
         Get
-            TotalExpense = _totalExpense
-            Return TotalExpense
+            Return _totalExpense
         End Get
         Set(value As Double)
             If Not IsNothing(value) Then
@@ -223,9 +222,7 @@ Public NotInheritable Class ExpenseViewModel
     ''' a total of 300 and a balance of 700, shown in green.
     ''' </summary>
     Private Sub RemoveExpense()
-        Dim index As Integer = 0
-
-        If ListofExpense.Count.Equals(index) OrElse ItemIndex < 0 Then
+        If ListofExpense.Count.Equals(0) OrElse ItemIndex < 0 Then
 
         Else
             'Remove Pie chart Value 
@@ -388,11 +385,9 @@ Public NotInheritable Class ExpenseViewModel
     ''' left unchanged.
     ''' </summary>
     Private Sub AddExpense()
-
-        Dim cPercentage As CalculatePercentage = New CalculatePercentage()
         If Price > 0.00 Then
             ' Add Category if not presented in the list
-            If IsExpenseExit(Category) Then
+            If IsNewCategory(Category) Then
                 ' A new Expense is built from the model's price and category. Later edits of the
                 ' input fields do not reach the listed entry.
                 ListofExpense.Add(New Expense With {
@@ -429,17 +424,17 @@ Public NotInheritable Class ExpenseViewModel
     ''' Returns True when no listed entry has this category, and True on an empty list. The
     ''' comparison is case-sensitive, so "Food" and "food" count as different categories.
     ''' </summary>
-    Public Function IsExpenseExit(value As String) As Boolean
-        Dim exist As Boolean = True
+    Public Function IsNewCategory(value As String) As Boolean
+        Dim isNew As Boolean = True
         Dim index As Integer = 0
         While index < ListofExpense.Count
             If ListofExpense(index).Category.Equals(value) Then
-                exist = False
+                isNew = False
                 Exit While
             End If
             index += 1
         End While
-        Return exist
+        Return isNew
     End Function
 #End Region
 
