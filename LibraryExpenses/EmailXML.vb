@@ -28,7 +28,6 @@ Public NotInheritable Class EmailXML
         sc.UseDefaultCredentials = False
         sc.Credentials = New NetworkCredential(email, password)
         sc.EnableSsl = True
-        message = New MailMessage()
         message.From = New MailAddress(email)
         message.Attachments.Add(attach)
         Try

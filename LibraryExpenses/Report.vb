@@ -42,7 +42,6 @@ Inherits MarshalByRefObject
         flowDoc = New FlowDocument
         Dim TitleReport As New Paragraph
         Dim DateReport As New Paragraph
-        Dim Table As New Paragraph
 
         Dim titleTable As New Table
         TitleReport.Inlines.Add(New Bold(New Run("Budget report")))
@@ -65,9 +64,7 @@ Inherits MarshalByRefObject
         titleTable.RowGroups(0).Rows.Add(New TableRow)
 
         'Assign the new row to a variable to simplify the code
-        Dim currentRow As TableRow = New TableRow
-
-        currentRow = titleTable.RowGroups(0).Rows(0)
+        Dim currentRow As TableRow = titleTable.RowGroups(0).Rows(0)
         currentRow.Background = Brushes.DarkBlue
         currentRow.Foreground = Brushes.White
         currentRow.FontSize = 12
@@ -149,7 +146,6 @@ Inherits MarshalByRefObject
             MsgBox(exc.Message)
             xpsd.Close()
             System.IO.File.Delete(filename)
-        Finally
         End Try
 
         Return Nothing

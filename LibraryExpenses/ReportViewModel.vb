@@ -84,9 +84,6 @@ Public Class ReportViewModel
         End Set
     End Property
     Private Sub ExportReport()
-
-        Dim currentDate As Date
-        currentDate = Date.Today
         ' Always saves under the same fixed base name.
         report.SaveReport("FinancialOutlook_ExpenseReport")
 
