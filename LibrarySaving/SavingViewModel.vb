@@ -262,8 +262,8 @@ Public NotInheritable Class SavingViewModel
         ' The term name was set on the model directly above; going through the property raises the
         ' change for the view.
         TermName = SavingModel.SavingTermName
-        ' Math.Round rounds midpoints to even by default, so a balance of 1157.625 becomes
-        ' 1157.62.
+        ' Math.Round rounds midpoints to even by default. 1000 at 5% for three years computes as
+        ' 1157.6250000000002, just above the midpoint, so it becomes 1157.63.
         TotalBalance = Math.Round(_totalBalance, 2)
         FutureValue = Math.Round(_totalBalance, 2)
         ' Assigning through the property raises LineValue so the chart rebinds to the new points.
