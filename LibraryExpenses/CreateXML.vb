@@ -10,7 +10,7 @@ Public NotInheritable Class CreateXML
     ''' </summary>
     Public Sub ReportXML(ByVal ListofExpense As ObjectModel.ObservableCollection(Of Expense))
         Dim i As Integer = 0
-        Dim c As Integer = 1
+        Dim id As Integer = 1
         Dim doc As XmlWriter = Nothing
         Dim setting As New XmlWriterSettings
         setting.Indent = True
@@ -22,13 +22,13 @@ Public NotInheritable Class CreateXML
         doc.WriteStartElement("BudgetList")
         While i < ListofExpense.Count
             doc.WriteStartElement("Budget")
-            ' c runs one ahead of i, so IDs are 1, 2, 3… in list order.
-            doc.WriteAttributeString("ID", c)
+            ' id runs one ahead of i, so IDs are 1, 2, 3… in list order.
+            doc.WriteAttributeString("ID", id)
             doc.WriteElementString("Category", ListofExpense(i).Category)
             doc.WriteElementString("Price", ListofExpense(i).Price)
             doc.WriteEndElement()
             i += 1
-            c += 1
+            id += 1
         End While
         doc.WriteEndElement()
 
